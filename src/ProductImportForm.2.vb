@@ -125,12 +125,6 @@ Partial Public Class ProductImportForm
 
         'Xml格納パス・ファイル設定
         Call subXml_画面定義_Read()
-        ' Item 101 to 103 entries only exist after subXml_画面定義_Read, so these paths must be built
-        ' after it. The OK file name carries the run date, giving one file per day. The NG file
-        ' name has no date, so each run uses the same name.
-        gstrReadFile = gudt項目Data(101).strDummy & "\" & gudt項目Data(101).strName
-        gstrOKFile = gudt項目Data(102).strDummy & "\" & gudt項目Data(102).strName & "_" & Format(Now, "yyyyMMdd") & ".csv"
-        gstrNGFile = gudt項目Data(103).strDummy & "\" & gudt項目Data(103).strName & ".csv"
 
         ' A flag of 1 on item 2 hides the store code and name labels.
         If gudt項目Data(2).intFlag = 1 Then
@@ -146,7 +140,7 @@ Partial Public Class ProductImportForm
 
         'ヘッダー情報の表示
         CntHP.mcntHP_NAME(0) = gHeaderTitle     ' あれば
-        CntHP.mcntHP_NAME(1) = gstrName         ' あれば
+        CntHP.mcntHP_NAME(1) = gstrIni名称      ' あれば
         CntHP.mcntHP_NAME(2) = gstrVER          ' あれば
         CntHP.mcntHP_NAME(3) = "店舗番号:"       ' あれば
         ' "####0" always prints at least one digit, so a code of 0 shows as "0".

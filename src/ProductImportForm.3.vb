@@ -251,6 +251,7 @@ Partial Public Class ProductImportForm
                 ' The screen is reinitialised only when the dialog reports that settings were
                 ' saved.
                 If frm.gblnSetFlag = True Then
+                    Call subXml_画面定義_Read()
                     Call sub画面初期化()
                 End If
                 frm = Nothing

@@ -200,6 +200,12 @@ Partial Public Class ProductImportForm
             Call subXML_NoFile()
             Call subXml_to_項目Data()
         End If
+        ' Item 101 to 103 entries only exist after the definition is read, so these paths are built
+        ' here, and a re-read rebuilds them. The OK file name carries the run date, giving one file
+        ' per day. The NG file name has no date, so each run uses the same name.
+        gstrReadFile = gudt項目Data(101).strDummy & "\" & gudt項目Data(101).strName
+        gstrOKFile = gudt項目Data(102).strDummy & "\" & gudt項目Data(102).strName & "_" & Format(Now, "yyyyMMdd") & ".csv"
+        gstrNGFile = gudt項目Data(103).strDummy & "\" & gudt項目Data(103).strName & ".csv"
 
     End Sub
     ''' <summary>

@@ -14,8 +14,8 @@ Partial Class FrmQM1272_設定
 
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Me.CntFP = New cntFkeyPanel86.cntFkeyPanel86()
-        Me.CntHP = New cntHaedPanel86.cntHeadPanel86()
+        Me.CntFP = New cntFkeyPanel.cntFkeyPanel()
+        Me.CntHP = New cntHaedPanel.cntHeadPanel()
         Me.SuspendLayout()
         '
         'CntFP
@@ -48,7 +48,7 @@ Partial Class FrmQM1272_設定
 
     End Sub
 
-    Friend WithEvents CntFP As cntFkeyPanel86.cntFkeyPanel86
-    Friend WithEvents CntHP As cntHaedPanel86.cntHeadPanel86
+    Friend WithEvents CntFP As cntFkeyPanel.cntFkeyPanel
+    Friend WithEvents CntHP As cntHaedPanel.cntHeadPanel
 
 End Class
