@@ -38,7 +38,7 @@ Partial Public Class ProductImportForm
                         If gudt項目Data(j).intColam = i + 1 Then
                             'データーのチェック（マスターチェックよりも前に実行）
                             '名称0(文字列)、数値0(float)、Byte0(ZeroFill)、NULL 0(NULLOK)
-                            If FncCSV_Data_Check_Main(intLine, j, Replace(work(i), """", "").Trim) = False Then
+                            If FncCSV_Data_Check_Main(intLine, j, work(i).Replace("""", "").Trim) = False Then
                                 '文字列の数値チェックでエラー時
                                 FncCSV_Data_処理 = False
                                 ' This leaves only the j loop; the check below ends the column
