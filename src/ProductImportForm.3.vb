@@ -112,7 +112,7 @@ Partial Public Class ProductImportForm
                 NgCountLabel.Text = VB.Format(gintNG_Co, "#0")
 
                 Fkey(1) = True
-                Fkey(3) = False
+                Fkey(3) = True
 
                 ' The print, PDF and export keys (F5 to F8) only work on rejected rows, so they
                 ' are enabled only when some exist.

@@ -102,6 +102,16 @@ Public Module Harness
         Return frm
     End Function
 
+    '画面を閉じ、読込ファイルの保持を解く（プロセスの終了の代わり）
+    Public Sub CloseForm(ByVal frm As Form)
+        frm.Close()
+        Pump()
+        If gblnRead_File_Lock Then Fs_READ.Close()
+        If gblnOK_File_Lock Then Fs_OK.Close()
+        If gblnNG_File_Lock Then Fs_NG.Close()
+        gblnRead_File_Lock = False : gblnOK_File_Lock = False : gblnNG_File_Lock = False
+    End Sub
+
     Public Sub Pump()
         For i As Integer = 1 To 20
             Application.DoEvents()
@@ -126,7 +136,8 @@ Public Module Harness
     '開いているモーダル画面（メッセージボックスを含む）に順に答える
     Private Sub mTimer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles mTimer.Tick
         mAnswered.RemoveAll(Function(f) Not f.Visible)
-        For Each f As Form In Application.OpenForms
+        For i As Integer = Application.OpenForms.Count - 1 To 0 Step -1
+            Dim f As Form = Application.OpenForms(i)
             If f.Modal AndAlso f.Visible AndAlso Not mAnswered.Contains(f) Then
                 If f.GetType().Name = "MessageBoxForm" Then
                     Messages.Add(MessageText(f))

@@ -20,7 +20,7 @@ Public Class StartTests
         Assert.Equal("1", hp.mcntHP_NAME(6))
         Assert.Equal("1", hp.mcntHP_NAME(8))
         Assert.Equal("本部 担当", hp.mcntHP_NAME(9))
-        frm.Close()
+        CloseForm(frm)
     End Sub
 
     <Fact>
