@@ -644,18 +644,16 @@ Fnc実行処理_Exit:
                 MsgBox("実行処理を終了しました。")
                 gobjCommDB.psbログ出力("実行処理を終了しました。")
             Else
-                '自動実行時はログ出力＆自動終了
+                '自動実行時はログ出力（終了は自動実行の呼出し元で行う）
                 gobjCommDB.psbログ出力("実行処理を終了しました。")
-                Me.Close()
             End If
         Else
             If gblnAutoRun = False Then
                 MsgBox("実行中にエラーが発生しました。")
                 gobjCommDB.psbログ出力("実行中にエラーが発生しました。")
             Else
-                '自動実行時はログ出力＆自動終了
+                '自動実行時はログ出力（終了は自動実行の呼出し元で行う）
                 gobjCommDB.psbログ出力("実行中にエラーが発生しました。")
-                Me.Close()
             End If
         End If
 
