@@ -169,7 +169,7 @@ Partial Public Class ProductImportForm
         Fkey(12) = False
         Fkey(13) = True
         Fkey(17) = True
-        Fkey(21) = False
+        Fkey(21) = True
         subFkey_Function()
 
         CntFP.mcntFPstrMsg = ""
