@@ -7,6 +7,10 @@ Public Class ReadTests
         "2,4900000000023,10,0,外税,ｿﾄ,12,0,1100,550,1200,0,0,0,0"}
 
     Public Sub New()
+        SetUpMasters()
+    End Sub
+
+    Public Shared Sub SetUpMasters()
         ResetFiles()
         Sql("DELETE FROM tenpo_mst; DELETE FROM sname_mst; DELETE FROM bumon_mst; DELETE FROM tax_mst; DELETE FROM syohn; DELETE FROM syohn_send;" &
             "DELETE FROM tanto_mst WHERE cd <> 1; UPDATE tanto_mst SET name = '本部 担当', password = 0, level = 1 WHERE cd = 1;" &

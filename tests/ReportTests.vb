@@ -4,7 +4,7 @@ Public Class ReportTests
 
     <Fact>
     Public Sub Print_WritesOnlyErrorRowsWithHeadingsAndMessages()
-        ResetFiles()
+        ReadTests.SetUpMasters()
         Dim printDir As String = Path.Combine(Application.StartupPath, "PRINT")
         If Directory.Exists(printDir) Then Directory.Delete(printDir, True)
         ReadTests.WriteCsv(ReadTests.GoodRows(0), "1,4901234567890,10,0,JAN誤り,ｼﾞｬﾝ,2,0,1000,500,1200,0,0,0,0")
