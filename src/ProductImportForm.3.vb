@@ -89,8 +89,6 @@ Partial Public Class ProductImportForm
                 'CSV書き込み処理呼び出し
                 '**********************************************************************************
                 ExportCsv()
-                ' This clears whatever status ExportCsv left on the panel.
-                Me.CntFP.mcntFPstrMsg = ""
                 Me.CntFP.cntsubFP_Disp(5)
 
             Case 9

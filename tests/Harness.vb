@@ -34,7 +34,7 @@ Public Module Harness
 
     Public Sub ResetFiles()
         If Directory.Exists(WorkDir) Then Directory.Delete(WorkDir, True)
-        For Each d As String In {"DATA", "BACK", "ERR", "LOG", "CSV"}
+        For Each d As String In {"DATA", "BACK", "ERR", "LOG", "CSV", "PDF"}
             Directory.CreateDirectory(Path.Combine(WorkDir, d))
         Next
         Directory.CreateDirectory(IniDir)

@@ -247,6 +247,7 @@ Namespace DataDynamics.ActiveReports
             mtxt.ReadOnly = True
             mtxt.ScrollBars = ScrollBars.Both
             mtxt.WordWrap = False
+            mtxt.TabStop = False
             mtxt.Dock = DockStyle.Fill
             mtxt.Font = New Font(FontFamily.GenericMonospace, 10.0!)
             Me.Controls.Add(mtxt)
@@ -300,10 +301,44 @@ End Namespace
 Namespace DataDynamics.ActiveReports.Export.Pdf
 
     Public Class PdfExport
-        'ページの行をテキストとして持つPDFファイルを書く
+        Private Const FontFile As String = "/usr/share/fonts/opentype/ipafont-gothic/ipag.ttf"
+
+        'ページの行を A4 横のページに等幅の日本語フォントで書き、PDFsharp で保存する
         Public Shared Sub Export(ByVal document As Document.Document, ByVal filePath As String)
-            Throw New NotImplementedException()
+            If PdfSharp.Fonts.GlobalFontSettings.FontResolver Is Nothing Then
+                PdfSharp.Fonts.GlobalFontSettings.FontResolver = New FontResolver
+            End If
+            Dim font As New PdfSharp.Drawing.XFont("IPAGothic", 9, PdfSharp.Drawing.XFontStyleEx.Regular, _
+                New PdfSharp.Drawing.XPdfFontOptions(PdfSharp.Pdf.PdfFontEncoding.Unicode))
+            Using pdf As New PdfSharp.Pdf.PdfDocument
+                For Each lines As List(Of String) In document.Pages
+                    Dim page As PdfSharp.Pdf.PdfPage = pdf.AddPage()
+                    page.Size = PdfSharp.PageSize.A4
+                    page.Orientation = PdfSharp.PageOrientation.Landscape
+                    Using g As PdfSharp.Drawing.XGraphics = PdfSharp.Drawing.XGraphics.FromPdfPage(page)
+                        For i As Integer = 0 To lines.Count - 1
+                            g.DrawString(lines(i), font, PdfSharp.Drawing.XBrushes.Black, 30, 30 + i * 10.5, _
+                                         PdfSharp.Drawing.XStringFormats.TopLeft)
+                        Next
+                    End Using
+                Next
+                pdf.Save(filePath)
+            End Using
         End Sub
+
+        'どのフォント名にも IPA ゴシックを渡す
+        Private Class FontResolver
+            Implements PdfSharp.Fonts.IFontResolver
+
+            Public Function ResolveTypeface(ByVal familyName As String, ByVal bold As Boolean, ByVal italic As Boolean) As PdfSharp.Fonts.FontResolverInfo _
+                Implements PdfSharp.Fonts.IFontResolver.ResolveTypeface
+                Return New PdfSharp.Fonts.FontResolverInfo("IPAGothic")
+            End Function
+
+            Public Function GetFont(ByVal faceName As String) As Byte() Implements PdfSharp.Fonts.IFontResolver.GetFont
+                Return IO.File.ReadAllBytes(FontFile)
+            End Function
+        End Class
     End Class
 
 End Namespace
