@@ -13,7 +13,7 @@ Namespace clsCommDB
 
         Private mstrSQL As String
 
-        Public Sub New(ByVal strSQL As String)
+        Public Sub New(Optional ByVal strSQL As String = Nothing)
             mstrSQL = strSQL
         End Sub
 
@@ -160,10 +160,6 @@ Namespace clsSYSTM
 
         Public mudtSYSTM(0) As typSYSTM
 
-        Public Sub New()
-            MyBase.New("SELECT kaisya, hasu FROM system_mst WHERE kaisya = @kaisya")
-        End Sub
-
         Public Sub subシステム_Clear_All()
             mudtSYSTM(0) = New typSYSTM
         End Sub
@@ -185,10 +181,6 @@ Namespace clsTAXMF
         Public mintZDATE As Integer
         Public mdecRITU1 As Decimal
         Public mdecRITU2 As Decimal
-
-        Public Sub New()
-            MyBase.New("SELECT cd AS ""CD"" FROM tax_mst WHERE kaisya = @kaisya")
-        End Sub
 
         '税番号から切替日と前後の税率(%)を読む
         Public Function fncTAXMF_Check() As Boolean

@@ -3,11 +3,7 @@
 Public Class ExecuteTests
 
     Public Sub New()
-        ResetFiles()
-        Sql("DELETE FROM tenpo_mst; DELETE FROM bumon_mst; DELETE FROM tax_mst; DELETE FROM syohn; DELETE FROM syohn_send;" &
-            "DELETE FROM tanto_mst WHERE cd <> 1; UPDATE system_mst SET hasu = 0;" &
-            "INSERT INTO tenpo_mst VALUES (1,1,'本店'),(1,2,'駅前店'); INSERT INTO bumon_mst VALUES (1,10,'食品',1,0);" &
-            "INSERT INTO tax_mst VALUES (1,1,20191001,8,10)")
+        ReadTests.SetUpMasters()
     End Sub
 
     <Fact>

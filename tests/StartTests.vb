@@ -5,8 +5,7 @@
 Public Class StartTests
 
     Public Sub New()
-        ResetFiles()
-        Sql("DELETE FROM tanto_mst WHERE cd <> 1; UPDATE tanto_mst SET name = '本部 担当', password = 0, level = 1 WHERE cd = 1")
+        ReadTests.SetUpMasters()
     End Sub
 
     <Fact>

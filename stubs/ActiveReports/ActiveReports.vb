@@ -56,11 +56,9 @@ Namespace DataDynamics.ActiveReports
             Dim lines As New List(Of String)
             Dim rows As New SortedDictionary(Of Integer, List(Of ARControl))
             For Each c As ARControl In Controls
-                If c.Visible AndAlso Not TypeOf c Is Line Then
+                If c.Visible Then
                     If Not rows.ContainsKey(c.Top) Then rows(c.Top) = New List(Of ARControl)
-                    rows(c.Top).Add(c)
-                ElseIf c.Visible Then
-                    If Not rows.ContainsKey(c.Top) Then rows(c.Top) = New List(Of ARControl)
+                    If Not TypeOf c Is Line Then rows(c.Top).Add(c)
                 End If
             Next
             For Each kv As KeyValuePair(Of Integer, List(Of ARControl)) In rows
@@ -189,7 +187,7 @@ Namespace DataDynamics.ActiveReports
                 Select Case c.DataField
                     Case ""
                     Case "PageNumber" : c.Text = CStr(page)
-                    Case "PageCount" : c.Text = Document.PageCountToken
+                    Case "PageCount" : c.Text = DataDynamics.ActiveReports.Document.Document.PageCountToken
                     Case Else
                         If Fields.Contains(c.DataField) Then c.Text = CStr(If(Fields(c.DataField).Value, ""))
                 End Select
@@ -200,7 +198,6 @@ Namespace DataDynamics.ActiveReports
         Public Sub Run()
             Dim header As Section = Sections("PageHeader")
             Dim detail As Section = Sections("Detail")
-            Dim footer As Section = Sections("PageFooter")
             Dim page As List(Of String) = Nothing
             Dim lines As List(Of String)
             Dim e As New FetchEventArgs
@@ -215,24 +212,19 @@ Namespace DataDynamics.ActiveReports
                 detail.OnFormat()
                 If Not detail.Visible Then Continue Do
                 lines = detail.Render()
-                If page Is Nothing OrElse page.Count + lines.Count > PageLines Then page = NewPage(header, footer)
+                If page Is Nothing OrElse page.Count + lines.Count > PageLines Then page = NewPage(header)
                 page.AddRange(lines)
             Loop
-            If page Is Nothing Then NewPage(header, footer)
+            If page Is Nothing Then NewPage(header)
             Document.Finish()
         End Sub
 
-        Private Function NewPage(ByVal header As Section, ByVal footer As Section) As List(Of String)
+        Private Function NewPage(ByVal header As Section) As List(Of String)
             Dim page As New List(Of String)
-            If footer IsNot Nothing AndAlso Document.Pages.Count > 0 AndAlso footer.Visible Then
-                Document.Pages(Document.Pages.Count - 1).AddRange(footer.Render())
-            End If
             Document.Pages.Add(page)
-            If header IsNot Nothing Then
-                Bind(header, Document.Pages.Count)
-                header.OnFormat()
-                If header.Visible Then page.AddRange(header.Render())
-            End If
+            Bind(header, Document.Pages.Count)
+            header.OnFormat()
+            If header.Visible Then page.AddRange(header.Render())
             Return page
         End Function
     End Class
