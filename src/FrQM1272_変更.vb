@@ -30,6 +30,7 @@ Public Class FrQM1272_変更
         grd定義.SetBounds(0, 0, 1012, 610)
         grd定義.AllowUserToAddRows = False
         grd定義.AllowUserToDeleteRows = False
+        grd定義.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.AllCells
         For Each strH As String In strHead
             grd定義.Columns.Add(strH, strH)
         Next

@@ -150,6 +150,11 @@ Partial Public Class ProductImportForm
 
         lblTouroku_Co.Text = ""
 
+        ' What the last read holds is released, so the file can be read again after a reset.
+        If gblnRead_File_Lock = True Then Fs_READ.Close() : gblnRead_File_Lock = False
+        If gblnOK_File_Lock = True Then Fs_OK.Close() : gblnOK_File_Lock = False
+        If gblnNG_File_Lock = True Then Fs_NG.Close() : gblnNG_File_Lock = False
+
         ' Store selection is set back to free selection with every group released, so a new import
         ' never reuses the last run's stores.
         gFrm店舗選択.mstr名称 = "対象店舗自由"

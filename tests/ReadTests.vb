@@ -50,6 +50,11 @@ Public Class ReadTests
         PressKey(frm, 3)
         Assert.True(frm.CntFP.mcntFPintF_FUNC(10))
         Assert.False(frm.CntFP.mcntFPintF_FUNC(12))
+        'F3 で読込ファイルの保持が解け、書き直したファイルを読める
+        WriteCsv(GoodRows(0))
+        PressKey(frm, 10)
+        Assert.Equal("1", frm.OkCountLabel.Text)
+        Assert.Equal("0", frm.NgCountLabel.Text)
         CloseForm(frm)
     End Sub
 
@@ -68,6 +73,9 @@ Public Class ReadTests
         Assert.Equal(2, gudtSYOHN.Length - 1)
         Assert.Contains("全体長(3)", gudtSYOHN(2).mstrErr)
         Assert.True(frm.CntFP.mcntFPintF_FUNC(10))
+        WriteCsv(GoodRows)
+        PressKey(frm, 10)
+        Assert.Equal("2", frm.OkCountLabel.Text)
         CloseForm(frm)
     End Sub
 
