@@ -184,9 +184,9 @@ Partial Public Class ProductImportForm
     Private Function FncByte_check(strData As String, intByte As Integer, intnumeric As Integer) As Boolean
 
         FncByte_check = True
-        ' Text length is counted in Shift_JIS bytes, so a full-width character takes 2 bytes. Any
-        ' nonzero intNumeric compares the value instead.
-        If intnumeric = 0 Then
+        ' Text length is counted in Shift_JIS bytes, so a full-width character takes 2 bytes. A
+        ' numeric value of a nonzero intNumeric is compared as a value instead.
+        If intnumeric = 0 OrElse IsNumeric(strData) = False Then
             'Byte数のチェック
             If System.Text.Encoding.GetEncoding("Shift_JIS") _
              .GetByteCount(strData) > intByte Then

@@ -726,6 +726,7 @@ Fnc実行処理_Exit:
                             gintTouroku_Co = gintTouroku_Co + 1
                         End If
                     End If
+                    If flgFlag = False Then Exit For
 
                 Next
             End If

@@ -180,6 +180,8 @@ Public Class RptQM1272_Out
         If gudt項目Data(8).intFlag = 1 Then
             '列ヘッダー項目名の編集
             lblH03.Text = gudt帳票ヘッダー項目Data(iCol).mstrHeaderNm3
+        Else
+            lblH03.Text = ""
         End If
 
         '列ヘッダー項目名の編集

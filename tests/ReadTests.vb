@@ -82,13 +82,16 @@ Public Class ReadTests
     <Fact>
     Public Sub Read_DateAndMasterChecksFollowTheDefinition()
         Sql("INSERT INTO sname_mst VALUES (1, 21, 3, '一級')")
-        EditDefinition(Function(s) s.Replace("最終売上,0000,000,00000", "最終売上,0001,016,00001").Replace("酒級,0000,000,00000", "酒級,0001,017,00001"))
-        WriteCsv(GoodRows(0) & ",20240230,3", GoodRows(0) & ",20240229,4", GoodRows(0) & ",0,3")
+        EditDefinition(Function(s) s.Replace("最終売上,0000,000,00000", "最終売上,0001,016,00001").Replace("酒級,0000,000,00000", "酒級,0001,017,00001") _
+                           .Replace(" 品番,0000,000,00000,000", " 品番,0001,018,00000,002"))
+        WriteCsv(GoodRows(0) & ",20240230,3,1", GoodRows(0) & ",20240229,4,1", GoodRows(0) & ",0,3,AB-1")
         Dim frm As ProductImportForm = StartForm()
         PressKey(frm, 10)
         Assert.Equal(",最終売上(DATE)", gudtSYOHN(1).mstrErr.Trim())
         Assert.Equal(",酒級(4)", gudtSYOHN(2).mstrErr.Trim())
         Assert.Equal(0, gudtSYOHN(3).mintERR)
+        '品番は数値か文字
+        Assert.Equal("AB-1", gudtSYOHN(3).mstrHINBAN)
         CloseForm(frm)
     End Sub
 
