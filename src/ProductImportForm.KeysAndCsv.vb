@@ -106,8 +106,8 @@ Partial Public Class ProductImportForm
                     Call sub画面初期化()
                     Exit Sub
                 End If
-                OkCountLabel.Text = VB.Format(gintOK_Co, "#0")
-                NgCountLabel.Text = VB.Format(gintNG_Co, "#0")
+                lblOK_Co.Text = VB.Format(gintOK_Co, "#0")
+                lblNG_Co.Text = VB.Format(gintNG_Co, "#0")
 
                 Fkey(1) = True
                 Fkey(3) = True
@@ -726,8 +726,8 @@ NEXT_PROC:
 
             FncCSV読込処理 = FncCSV読込処理_GO()
 
-            OkCountLabel.Text = VB.Format(gintOK_Co, "#0")
-            NgCountLabel.Text = VB.Format(gintNG_Co, "#0")
+            lblOK_Co.Text = VB.Format(gintOK_Co, "#0")
+            lblNG_Co.Text = VB.Format(gintNG_Co, "#0")
 
             gobjCommDB.psbログ出力("読込処理正常件数 ," & VB.Format(gintOK_Co, "#0") & "件")
             gobjCommDB.psbログ出力("読込処理異常件数 ," & VB.Format(gintNG_Co, "#0") & "件")
@@ -807,10 +807,10 @@ NEXT_PROC:
             ' The labels update every 100 lines with thousands separators, e.g. 1234 shows as
             ' "1,234". The caller rewrites them with "#0" afterwards.
             If WK_intSet Mod 100 = 0 Then
-                OkCountLabel.Text = VB.Format(gintOK_Co, "#,##0")
-                NgCountLabel.Text = VB.Format(gintNG_Co, "#,##0")
-                OkCountLabel.Refresh()
-                NgCountLabel.Refresh()
+                lblOK_Co.Text = VB.Format(gintOK_Co, "#,##0")
+                lblNG_Co.Text = VB.Format(gintNG_Co, "#,##0")
+                lblOK_Co.Refresh()
+                lblNG_Co.Refresh()
             End If
 
             CntFP.mcntFPintPbar(1) = WK_intSet

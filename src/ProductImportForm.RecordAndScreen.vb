@@ -135,8 +135,8 @@ Partial Public Class ProductImportForm
         txtNG_File.Text = gstrNGFile
 
         lblRead_Co.Text = ""
-        OkCountLabel.Text = ""
-        NgCountLabel.Text = ""
+        lblOK_Co.Text = ""
+        lblNG_Co.Text = ""
         lblTenpoNM.Text = ""
         lblSyori_Co.Text = ""
 

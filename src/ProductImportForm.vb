@@ -76,8 +76,8 @@ Partial Public Class ProductImportForm
         Me.chkUPDATE = New System.Windows.Forms.CheckBox
         Me.chkNEW = New System.Windows.Forms.CheckBox
         Me.lblRead_Co = New System.Windows.Forms.Label
-        Me.OkCountLabel = New System.Windows.Forms.Label
-        Me.NgCountLabel = New System.Windows.Forms.Label
+        Me.lblOK_Co = New System.Windows.Forms.Label
+        Me.lblNG_Co = New System.Windows.Forms.Label
         Me.lblSyori_Co = New System.Windows.Forms.Label
         Me.Label6 = New System.Windows.Forms.Label
         Me.lblTouroku_Co = New System.Windows.Forms.Label
@@ -228,31 +228,31 @@ Partial Public Class ProductImportForm
         Me.lblRead_Co.Text = "0 "
         Me.lblRead_Co.TextAlign = System.Drawing.ContentAlignment.MiddleRight
         '
-        'OkCountLabel
+        'lblOK_Co
         '
-        Me.OkCountLabel.BackColor = System.Drawing.Color.White
-        Me.OkCountLabel.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
-        Me.OkCountLabel.Font = New System.Drawing.Font("MS UI Gothic", 14.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.OkCountLabel.ForeColor = System.Drawing.Color.FromArgb(CType(CType(0, Byte), Integer), CType(CType(192, Byte), Integer), CType(CType(0, Byte), Integer))
-        Me.OkCountLabel.Location = New System.Drawing.Point(508, 312)
-        Me.OkCountLabel.Name = "lblOK_Co"
-        Me.OkCountLabel.Size = New System.Drawing.Size(124, 28)
-        Me.OkCountLabel.TabIndex = 15
-        Me.OkCountLabel.Text = "0 "
-        Me.OkCountLabel.TextAlign = System.Drawing.ContentAlignment.MiddleRight
+        Me.lblOK_Co.BackColor = System.Drawing.Color.White
+        Me.lblOK_Co.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
+        Me.lblOK_Co.Font = New System.Drawing.Font("MS UI Gothic", 14.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.lblOK_Co.ForeColor = System.Drawing.Color.FromArgb(CType(CType(0, Byte), Integer), CType(CType(192, Byte), Integer), CType(CType(0, Byte), Integer))
+        Me.lblOK_Co.Location = New System.Drawing.Point(508, 312)
+        Me.lblOK_Co.Name = "lblOK_Co"
+        Me.lblOK_Co.Size = New System.Drawing.Size(124, 28)
+        Me.lblOK_Co.TabIndex = 15
+        Me.lblOK_Co.Text = "0 "
+        Me.lblOK_Co.TextAlign = System.Drawing.ContentAlignment.MiddleRight
         '
-        'NgCountLabel
+        'lblNG_Co
         '
-        Me.NgCountLabel.BackColor = System.Drawing.Color.White
-        Me.NgCountLabel.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
-        Me.NgCountLabel.Font = New System.Drawing.Font("MS UI Gothic", 14.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.NgCountLabel.ForeColor = System.Drawing.Color.Red
-        Me.NgCountLabel.Location = New System.Drawing.Point(508, 340)
-        Me.NgCountLabel.Name = "lblNG_Co"
-        Me.NgCountLabel.Size = New System.Drawing.Size(124, 28)
-        Me.NgCountLabel.TabIndex = 16
-        Me.NgCountLabel.Text = "0 "
-        Me.NgCountLabel.TextAlign = System.Drawing.ContentAlignment.MiddleRight
+        Me.lblNG_Co.BackColor = System.Drawing.Color.White
+        Me.lblNG_Co.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
+        Me.lblNG_Co.Font = New System.Drawing.Font("MS UI Gothic", 14.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.lblNG_Co.ForeColor = System.Drawing.Color.Red
+        Me.lblNG_Co.Location = New System.Drawing.Point(508, 340)
+        Me.lblNG_Co.Name = "lblNG_Co"
+        Me.lblNG_Co.Size = New System.Drawing.Size(124, 28)
+        Me.lblNG_Co.TabIndex = 16
+        Me.lblNG_Co.Text = "0 "
+        Me.lblNG_Co.TextAlign = System.Drawing.ContentAlignment.MiddleRight
         '
         'lblSyori_Co
         '
@@ -400,8 +400,8 @@ Partial Public Class ProductImportForm
         Me.Controls.Add(Me.Label7)
         Me.Controls.Add(Me.lblSyori_Co)
         Me.Controls.Add(Me.Label6)
-        Me.Controls.Add(Me.NgCountLabel)
-        Me.Controls.Add(Me.OkCountLabel)
+        Me.Controls.Add(Me.lblNG_Co)
+        Me.Controls.Add(Me.lblOK_Co)
         Me.Controls.Add(Me.lblRead_Co)
         Me.Controls.Add(Me.GroupBox1)
         Me.Controls.Add(Me.lblTenpoNM)
@@ -438,15 +438,8 @@ Partial Public Class ProductImportForm
     Friend WithEvents chkUPDATE As System.Windows.Forms.CheckBox
     Friend WithEvents chkNEW As System.Windows.Forms.CheckBox
     Friend WithEvents lblRead_Co As System.Windows.Forms.Label
-    ''' <summary>
-    ''' Its Name is "lblOK_Co", not the field name, so anything that looks this control up by name
-    ''' must use that string.
-    ''' </summary>
-    Friend WithEvents OkCountLabel As System.Windows.Forms.Label
-    ''' <summary>
-    ''' Same here: its Name is "lblNG_Co".
-    ''' </summary>
-    Friend WithEvents NgCountLabel As System.Windows.Forms.Label
+    Friend WithEvents lblOK_Co As System.Windows.Forms.Label
+    Friend WithEvents lblNG_Co As System.Windows.Forms.Label
     Friend WithEvents lblSyori_Co As System.Windows.Forms.Label
     Friend WithEvents Label6 As System.Windows.Forms.Label
     Friend WithEvents lblTouroku_Co As System.Windows.Forms.Label

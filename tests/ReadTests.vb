@@ -36,8 +36,8 @@ Public Class ReadTests
                  GoodRows(1))
         Dim frm As ProductImportForm = StartForm()
         PressKey(frm, 10)
-        Assert.Equal("2", frm.OkCountLabel.Text)
-        Assert.Equal("8", frm.NgCountLabel.Text)
+        Assert.Equal("2", frm.lblOK_Co.Text)
+        Assert.Equal("8", frm.lblNG_Co.Text)
         Dim errs As String() = Enumerable.Range(1, 10).Select(Function(i) gudtSYOHN(i).mstrErr.Trim()).ToArray()
         Assert.Equal({"", ",店舗(Nu)", ",部門(N)", ",店舗(Z)", ",商品名漢字(B)", ",店舗(99)", ",部門(20)",
                       ",商品(4901234567890),サブ商品(4901234567890)", ",税(売上)(C)", ""}, errs)
@@ -53,8 +53,8 @@ Public Class ReadTests
         'F3 で読込ファイルの保持が解け、書き直したファイルを読める
         WriteCsv(GoodRows(0))
         PressKey(frm, 10)
-        Assert.Equal("1", frm.OkCountLabel.Text)
-        Assert.Equal("0", frm.NgCountLabel.Text)
+        Assert.Equal("1", frm.lblOK_Co.Text)
+        Assert.Equal("0", frm.lblNG_Co.Text)
         CloseForm(frm)
     End Sub
 
@@ -75,7 +75,7 @@ Public Class ReadTests
         Assert.True(frm.CntFP.mcntFPintF_FUNC(10))
         WriteCsv(GoodRows)
         PressKey(frm, 10)
-        Assert.Equal("2", frm.OkCountLabel.Text)
+        Assert.Equal("2", frm.lblOK_Co.Text)
         CloseForm(frm)
     End Sub
 
