@@ -5,8 +5,8 @@ Partial Public Class ProductImportForm
     ''' Stores one CSV item (intXml) into row intLine of gudtSYOHN. The result is always True. A bad
     ''' value is reported only on the row, by setting mintERR to 1 and appending to mstrErr.
     ''' </summary>
-    Private Function FncFncCSV_Data_Set(ByVal intLine As Integer, ByVal intXml As Integer, ByVal strData As String) As Boolean
-        FncFncCSV_Data_Set = True
+    Private Function FncCSV_Data_Set(ByVal intLine As Integer, ByVal intXml As Integer, ByVal strData As String) As Boolean
+        FncCSV_Data_Set = True
         Dim strXmlName As String = ""
         Dim intXmlCheck As Integer = 0
         intXmlCheck = 0

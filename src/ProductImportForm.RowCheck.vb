@@ -23,8 +23,8 @@ Partial Public Class ProductImportForm
         ' A row with too few columns is rejected whole. Columns beyond gintMax_colam are ignored.
         If work.Length < gintMax_colam Then
             '項目数が少ない
-            Call FncFncCSV_Data_Set(intLine, 90, "1")
-            Call FncFncCSV_Data_Set(intLine, 91, "全体長(" & work.Length & ")")
+            Call FncCSV_Data_Set(intLine, 90, "1")
+            Call FncCSV_Data_Set(intLine, 91, "全体長(" & work.Length & ")")
 
             FncCSV_Data_処理 = False
         Else
@@ -116,8 +116,8 @@ Partial Public Class ProductImportForm
 
             Else
                 'error　Null
-                Call FncFncCSV_Data_Set(intLine, 90, "1")
-                Call FncFncCSV_Data_Set(intLine, 91, strItemName & "(Nu)")
+                Call FncCSV_Data_Set(intLine, 90, "1")
+                Call FncCSV_Data_Set(intLine, 91, strItemName & "(Nu)")
 
             End If
 
@@ -131,22 +131,22 @@ Partial Public Class ProductImportForm
                     'data桁数チェック
                     If FncByte_check(strData, intByte, intNumeric) = False Then
                         'byteの数が多い
-                        Call FncFncCSV_Data_Set(intLine, 90, "1")
-                        Call FncFncCSV_Data_Set(intLine, 91, strItemName & "(B)")
+                        Call FncCSV_Data_Set(intLine, 90, "1")
+                        Call FncCSV_Data_Set(intLine, 91, strItemName & "(B)")
                     Else
                         '通常処理 
-                        Call FncFncCSV_Data_Set(intLine, intXml, strData)
+                        Call FncCSV_Data_Set(intLine, intXml, strData)
                     End If
                 Else
                     'error　Zero
-                    Call FncFncCSV_Data_Set(intLine, 90, "1")
-                    Call FncFncCSV_Data_Set(intLine, 91, strItemName & "(Z)")
+                    Call FncCSV_Data_Set(intLine, 90, "1")
+                    Call FncCSV_Data_Set(intLine, 91, strItemName & "(Z)")
                 End If
             Else
                 'error 数値
-                Call FncFncCSV_Data_Set(intLine, 90, "1")
+                Call FncCSV_Data_Set(intLine, 90, "1")
                 ' The message suffix gives the failed rule: Nu empty, N numeric, Z zero, B length.
-                Call FncFncCSV_Data_Set(intLine, 91, strItemName & "(N)")
+                Call FncCSV_Data_Set(intLine, 91, strItemName & "(N)")
             End If
 
         End If

@@ -57,7 +57,7 @@ Public Class RptQM1272_Out
         Me.InitializeReport()
     End Sub
 
-    Private Sub RptMt0713_Out_DataInitialize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.DataInitialize
+    Private Sub RptQM1272_Out_DataInitialize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.DataInitialize
         ' With this setting the header shows only a running total over the whole report, so the
         ' current-page box and its label are hidden and Label6 is moved left.
         If gintIniTotalPage = 1 Then
@@ -102,7 +102,7 @@ Public Class RptQM1272_Out
         gcntFP.mcntFPintPbar(0) = mintDataMax               'プログレスバー用全焼数
     End Sub
 
-    Private Sub RptMt0713_Out2_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles MyBase.FetchData
+    Private Sub RptQM1272_Out_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles MyBase.FetchData
         Dim iI As Integer
         ' An empty array ends the report on the first fetch.
         If mintI > mintDataMax - 1 Then
