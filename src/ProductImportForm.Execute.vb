@@ -326,7 +326,7 @@ FncDate_Chek_Exit:
                 ' The rate switches on mintZDATE. A date before it, or a zero mintZDATE, uses
                 ' mdecRITU1. From that date onward mdecRITU2 applies.
                 If .mintZDATE = 0 Or _
-                    .mintZDATE > CInt(intDate) Then
+                    .mintZDATE > intDate Then
                     decTax = .mdecRITU1
                 Else
                     decTax = .mdecRITU2

@@ -196,8 +196,8 @@ Partial Public Class ProductImportForm
         Else
             ' The numeric limit is the largest number with intByte digits, e.g. intByte 5 gives
             ' 10^5 - 1 = 99999.
-            Dim len As Long = CLng(Math.Pow(10, CDbl(intByte)) - 1)
-            If CLng(strData) > CLng(len) Then
+            Dim lngMax As Long = CLng(Math.Pow(10, intByte) - 1)
+            If CLng(strData) > lngMax Then
                 'Byteの数が大きい
                 FncByte_check = False
             End If

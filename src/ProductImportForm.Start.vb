@@ -69,22 +69,22 @@ Partial Public Class ProductImportForm
         ' Each setting goes through CType, so a value that cannot convert raises an exception
         ' during Load.
         gintIni店舗 = CType(gobjCommDB.Xml初期設定.Xml店舗, Integer)
-        gstrIni名称 = CType(gobjCommDB.Xml初期設定.Xml名称, String)
+        gstrIni名称 = gobjCommDB.Xml初期設定.Xml名称
         gintIni端末 = CType(gobjCommDB.Xml初期設定.Xml端末, Integer)
-        gstrIni端末名称 = CType(gobjCommDB.Xml初期設定.Xml端末名称, String)
+        gstrIni端末名称 = gobjCommDB.Xml初期設定.Xml端末名称
         glngIni担当者 = CType(gobjCommDB.Xml初期設定.Xml担当者, Long)
         gintInt複数起動 = CType(gobjCommDB.Xml初期設定.Xml複数起動, Integer)
-        gstrIniオラクル = CType(gobjCommDB.Xml初期設定.Xmlオラクル, String)
-        gstrIniCSV_READ_PATH = CType(gobjCommDB.Xml初期設定.XmlCSV_READ_PATH, String)
-        gstrIniCSV_READ_PATHLast = CType(gobjCommDB.Xml初期設定.XmlCSV_READ_PATHLast, String)
+        gstrIniオラクル = gobjCommDB.Xml初期設定.Xmlオラクル
+        gstrIniCSV_READ_PATH = gobjCommDB.Xml初期設定.XmlCSV_READ_PATH
+        gstrIniCSV_READ_PATHLast = gobjCommDB.Xml初期設定.XmlCSV_READ_PATHLast
         gintIniCSV_READ_Last = CType(gobjCommDB.Xml初期設定.XmlCSV_READ_Last, Integer)
-        gstrIniCSV_WRITE_PATH = CType(gobjCommDB.Xml初期設定.XmlCSV_WRITE_PATH, String)
-        gstrIniCSV_WRITE_PATHLast = CType(gobjCommDB.Xml初期設定.XmlCSV_WRITE_PATHLast, String)
+        gstrIniCSV_WRITE_PATH = gobjCommDB.Xml初期設定.XmlCSV_WRITE_PATH
+        gstrIniCSV_WRITE_PATHLast = gobjCommDB.Xml初期設定.XmlCSV_WRITE_PATHLast
         gintIniCSV_WRITE_Last = CType(gobjCommDB.Xml初期設定.XmlCSV_WRITE_Last, Integer)
-        gstrIniEXCEL_PATH = CType(gobjCommDB.Xml初期設定.XmlEXCEL_PATH, String)
-        gstrIniPDF_PATH = CType(gobjCommDB.Xml初期設定.XmlPDF_PATH, String)
-        gstrIniLOG_PATH = CType(gobjCommDB.Xml初期設定.XmlLOG_PATH, String)
-        gstrIniLOG = CType(gobjCommDB.Xml初期設定.XmlLOG, String)
+        gstrIniEXCEL_PATH = gobjCommDB.Xml初期設定.XmlEXCEL_PATH
+        gstrIniPDF_PATH = gobjCommDB.Xml初期設定.XmlPDF_PATH
+        gstrIniLOG_PATH = gobjCommDB.Xml初期設定.XmlLOG_PATH
+        gstrIniLOG = gobjCommDB.Xml初期設定.XmlLOG
         gintIni端末Level = CType(gobjCommDB.Xml初期設定.Xml端末Level, Integer)
         gintIni担当Level = CType(gobjCommDB.Xml初期設定.Xml担当Level, Integer)
         gintIniメンテMode = CType(gobjCommDB.Xml初期設定.XmlメンテMode, Integer)
@@ -93,7 +93,7 @@ Partial Public Class ProductImportForm
         gintIniPrintNo = CType(gobjCommDB.Xml初期設定.XmlPrintNo, Integer)
         gintIni検索 = CType(gobjCommDB.Xml初期設定.Xml検索, Integer)
         gintIni処理店舗 = CType(gobjCommDB.Xml初期設定.Xml処理店舗, Integer)
-        gstrIniプリンター = CType(gobjCommDB.Xml初期設定.Xmlプリンター, String)
+        gstrIniプリンター = gobjCommDB.Xml初期設定.Xmlプリンター
 
         gintIni週開始曜日 = CType(gobjCommDB.Xml初期設定.Xml週開始曜日, Integer)
         gintIni下代表示 = CType(gobjCommDB.Xml初期設定.Xml下代表示, Integer) 'ADD 2012/02/24
