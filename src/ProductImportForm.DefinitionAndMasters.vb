@@ -295,28 +295,26 @@ Partial Public Class ProductImportForm
     ''' from strings on assignment.
     ''' </summary>
     Private Sub sub各項目定義変換処理(ByVal strData() As String, ByVal intI As Integer)
-        Dim X As Integer
 
-        X = intI
-        gudt項目Data(X).strDummy = strData(0)
-        gudt項目Data(X).strName = strData(1)
-        gudt項目Data(X).intFlag = strData(2)
+        gudt項目Data(intI).strDummy = strData(0)
+        gudt項目Data(intI).strName = strData(1)
+        gudt項目Data(intI).intFlag = strData(2)
         ' Only slots up to 80 have an enabled flag. Any nonzero flag, including a negative one,
         ' counts as enabled.
         If intI <= 80 Then
-            gobjSyohn.mbln有効(intI) = (gudt項目Data(X).intFlag <> 0)
+            gobjSyohn.mbln有効(intI) = (gudt項目Data(intI).intFlag <> 0)
         End If
-        gudt項目Data(X).intColam = strData(3)
+        gudt項目Data(intI).intColam = strData(3)
 
-        gudt項目Data(X).intCheck = strData(4)
-        gudt項目Data(X).intNumeric = strData(5)
-        gudt項目Data(X).intZero = strData(6)
-        gudt項目Data(X).intByte = strData(7)
-        gudt項目Data(X).intNull = strData(8)
+        gudt項目Data(intI).intCheck = strData(4)
+        gudt項目Data(intI).intNumeric = strData(5)
+        gudt項目Data(intI).intZero = strData(6)
+        gudt項目Data(intI).intByte = strData(7)
+        gudt項目Data(intI).intNull = strData(8)
 
         ' Only entries with a positive flag raise the maximum. Example: flags 1 with columns 3 and
         ' 7 and flag 0 with column 9 give a maximum of 7.
-        If gudt項目Data(X).intFlag > 0 And gudt項目Data(X).intColam > gintMax_colam Then gintMax_colam = gudt項目Data(X).intColam
+        If gudt項目Data(intI).intFlag > 0 And gudt項目Data(intI).intColam > gintMax_colam Then gintMax_colam = gudt項目Data(intI).intColam
     End Sub
 
     ''' <summary>
@@ -348,39 +346,37 @@ Partial Public Class ProductImportForm
     ''' least 31 fields.
     ''' </summary>
     Private Sub sub帳票ヘッダー項目定義変換処理(ByVal strData() As String, ByVal intI As Integer)
-        Dim X As Integer
 
-        X = intI
-        gudt帳票ヘッダー項目Data(X).mstrHeaderNm1 = strData(1)
-        gudt帳票ヘッダー項目Data(X).mstrHeaderNm2 = strData(2)
-        gudt帳票ヘッダー項目Data(X).mstrHeaderNm3 = strData(3)
-        gudt帳票ヘッダー項目Data(X).mstrHeaderNm4 = strData(4)
-        gudt帳票ヘッダー項目Data(X).mstrHeaderNm5 = strData(5)
-        gudt帳票ヘッダー項目Data(X).mstrHeaderNm6 = strData(6)
-        gudt帳票ヘッダー項目Data(X).mstrHeaderNm7 = strData(7)
-        gudt帳票ヘッダー項目Data(X).mstrHeaderNm8 = strData(8)
-        gudt帳票ヘッダー項目Data(X).mstrHeaderNm9 = strData(9)
-        gudt帳票ヘッダー項目Data(X).mstrHeaderNm10 = strData(10)
-        gudt帳票ヘッダー項目Data(X).mstrHeaderNm11 = strData(11)
-        gudt帳票ヘッダー項目Data(X).mstrHeaderNm12 = strData(12)
-        gudt帳票ヘッダー項目Data(X).mstrHeaderNm13 = strData(13)
-        gudt帳票ヘッダー項目Data(X).mstrHeaderNm14 = strData(14)
-        gudt帳票ヘッダー項目Data(X).mstrHeaderNm15 = strData(15)
-        gudt帳票ヘッダー項目Data(X).mstrHeaderNm16 = strData(16)
-        gudt帳票ヘッダー項目Data(X).mstrHeaderNm17 = strData(17)
-        gudt帳票ヘッダー項目Data(X).mstrHeaderNm18 = strData(18)
-        gudt帳票ヘッダー項目Data(X).mstrHeaderNm19 = strData(19)
-        gudt帳票ヘッダー項目Data(X).mstrHeaderNm20 = strData(20)
-        gudt帳票ヘッダー項目Data(X).mstrHeaderNm21 = strData(21)
-        gudt帳票ヘッダー項目Data(X).mstrHeaderNm22 = strData(22)
-        gudt帳票ヘッダー項目Data(X).mstrHeaderNm23 = strData(23)
-        gudt帳票ヘッダー項目Data(X).mstrHeaderNm24 = strData(24)
-        gudt帳票ヘッダー項目Data(X).mstrHeaderNm25 = strData(25)
-        gudt帳票ヘッダー項目Data(X).mstrHeaderNm26 = strData(26)
-        gudt帳票ヘッダー項目Data(X).mstrHeaderNm27 = strData(27)
-        gudt帳票ヘッダー項目Data(X).mstrHeaderNm28 = strData(28)
-        gudt帳票ヘッダー項目Data(X).mstrHeaderNm29 = strData(29)
-        gudt帳票ヘッダー項目Data(X).mstrHeaderNm30 = strData(30)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm1 = strData(1)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm2 = strData(2)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm3 = strData(3)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm4 = strData(4)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm5 = strData(5)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm6 = strData(6)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm7 = strData(7)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm8 = strData(8)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm9 = strData(9)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm10 = strData(10)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm11 = strData(11)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm12 = strData(12)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm13 = strData(13)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm14 = strData(14)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm15 = strData(15)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm16 = strData(16)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm17 = strData(17)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm18 = strData(18)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm19 = strData(19)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm20 = strData(20)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm21 = strData(21)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm22 = strData(22)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm23 = strData(23)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm24 = strData(24)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm25 = strData(25)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm26 = strData(26)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm27 = strData(27)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm28 = strData(28)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm29 = strData(29)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm30 = strData(30)
 
     End Sub
 
@@ -410,8 +406,6 @@ Partial Public Class ProductImportForm
 
     Private Sub SubDataTable_Tenpo()
 
-        Dim clsTenpo As clsTENPO.mclsTENPO
-
         Dim PCOLS0(0) As DataColumn
 
         ' The key column is typed Integer so that the Integer codes passed to FncTenpo_Check match
@@ -422,9 +416,7 @@ Partial Public Class ProductImportForm
         ' MissingPrimaryKeyException without one.
         gdtbTenpo.PrimaryKey = PCOLS0
 
-        clsTenpo = gobjTenpo
-
-        With clsTenpo
+        With gobjTenpo
 
             ' The company code is assigned before the fetch so the fetch call sees it.
             .mintKAISYA = gintIni会社
@@ -433,14 +425,8 @@ Partial Public Class ProductImportForm
 
         End With
 
-        ' This clears only the local reference. gobjTenpo stays set.
-        clsTenpo = Nothing
-
-
     End Sub
     Private Sub SubDataTable_bumon()
-
-        Dim clsBumon As clsBUMON.mclsBUMON
 
         Dim PCOLS0(0) As DataColumn
 
@@ -448,9 +434,7 @@ Partial Public Class ProductImportForm
 
         gdtbBumon.PrimaryKey = PCOLS0
 
-        clsBumon = gobjBumon
-
-        With clsBumon
+        With gobjBumon
 
             .mintKaisya = gintIni会社
 
@@ -458,11 +442,8 @@ Partial Public Class ProductImportForm
 
         End With
 
-        clsBumon = Nothing
-
     End Sub
     Private Sub SubDataTable_maker()
-        Dim clsMaker As clsMAKER.mclsMAKER
 
         Dim PCOLS0(0) As DataColumn
 
@@ -470,9 +451,7 @@ Partial Public Class ProductImportForm
 
         gdtbMaker.PrimaryKey = PCOLS0
 
-        clsMaker = gobjMaker
-
-        With clsMaker
+        With gobjMaker
 
             .mintKaisya = gintIni会社
 
@@ -480,11 +459,8 @@ Partial Public Class ProductImportForm
 
         End With
 
-        clsMaker = Nothing
-
     End Sub
     Private Sub SubDataTable_Class()
-        Dim clsClassObj As clsCLASS.mclsCLASS
 
         Dim PCOLS0(0) As DataColumn
 
@@ -492,9 +468,7 @@ Partial Public Class ProductImportForm
 
         gdtbClass.PrimaryKey = PCOLS0
 
-        clsClassObj = gobjClass
-
-        With clsClassObj
+        With gobjClass
 
             .mintKaisya = gintIni会社
 
@@ -502,11 +476,8 @@ Partial Public Class ProductImportForm
 
         End With
 
-        clsClassObj = Nothing
-
     End Sub
     Private Sub SubDataTable_Siire()
-        Dim clsSiire As clsSIIRE.mclsSIIRE
 
         Dim PCOLS0(0) As DataColumn
 
@@ -514,9 +485,7 @@ Partial Public Class ProductImportForm
 
         gdtbSiire.PrimaryKey = PCOLS0
 
-        clsSiire = gobjSiire
-
-        With clsSiire
+        With gobjSiire
 
             .mintKAISYA = gintIni会社
 
@@ -524,12 +493,8 @@ Partial Public Class ProductImportForm
 
         End With
 
-        clsSiire = Nothing
-
     End Sub
     Private Sub SubDataTable_Hinban()
-
-        Dim clsHinban As clsHINBAN.mclsHINBAN
 
         ' Product numbers are keyed by maker plus product number, so the same product number can
         ' appear once for each maker.
@@ -542,9 +507,7 @@ Partial Public Class ProductImportForm
 
         gdtbHinban.PrimaryKey = PCOLS0
 
-        clsHinban = gobjHinban
-
-        With clsHinban
+        With gobjHinban
 
             .mintKAISYA = gintIni会社
 
@@ -552,12 +515,8 @@ Partial Public Class ProductImportForm
 
         End With
 
-        clsHinban = Nothing
-
     End Sub
     Private Sub SubDataTable_Tanto()
-
-        Dim clsTanto As clsTANTO.mclsTANTO
 
         Dim PCOLS0(0) As DataColumn
 
@@ -566,9 +525,7 @@ Partial Public Class ProductImportForm
 
         gdtbTanto.PrimaryKey = PCOLS0
 
-        clsTanto = gobjTanto
-
-        With clsTanto
+        With gobjTanto
 
             .mintKAISYA = gintIni会社
 
@@ -576,11 +533,8 @@ Partial Public Class ProductImportForm
 
         End With
 
-        clsTanto = Nothing
-
     End Sub
     Private Sub SubDataTable_Sname()
-        Dim clsSname As clsSNAME.mclsSNAME
 
         Dim PCOLS0(1) As DataColumn
 
@@ -590,17 +544,13 @@ Partial Public Class ProductImportForm
 
         gdtbSname.PrimaryKey = PCOLS0
 
-        clsSname = gobjSname
-
-        With clsSname
+        With gobjSname
 
             .mintKaisya = gintIni会社
 
             .fncSQL_DataTable_Index_Get(gdtbSname)
 
         End With
-
-        clsSname = Nothing
 
     End Sub
 

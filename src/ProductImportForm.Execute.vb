@@ -185,13 +185,10 @@ FncDate_Chek_Exit:
 
     Private Sub SubUKIN_Set(ByVal intLine As Integer)
 
-        Dim decUKIN As Decimal
-        Dim decUKINS As Decimal
         Dim intBumon As Integer
         Dim intTaxNo As Integer
         Dim intURITAX As Integer
         Dim intCulDATE As Integer
-        Dim I As Integer
 
 
         ' Today's date picks the tax rate, so the same file can convert differently on different
@@ -201,10 +198,7 @@ FncDate_Chek_Exit:
         ' again before every conversion.
         gobj共通TAX.mintInKeta = 0
 
-        I = intLine
-        decUKIN = gudtSYOHN(I).mdecUKIN
-        decUKINS = gudtSYOHN(I).mdecUKINS
-        intBumon = gudtSYOHN(I).mintBUMON
+        intBumon = gudtSYOHN(intLine).mintBUMON
 
         '部門取得
         With gobjBumon
@@ -222,23 +216,23 @@ FncDate_Chek_Exit:
 
         ' Codes 0 and 2 derive mdecUKINS from mdecUKIN. Code 1 derives mdecUKIN from mdecUKINS.
         ' Code 9 follows the department's mintURITAX instead.
-        Select Case gudtSYOHN(I).mintURITAX
+        Select Case gudtSYOHN(intLine).mintURITAX
             Case 0, 2 '内
-                gudtSYOHN(I).mdecUKINS = _
-                    FncTaxSyori(intCulDATE, intTaxNo, 1, mintHasu, True, gudtSYOHN(I).mdecUKIN)
+                gudtSYOHN(intLine).mdecUKINS = _
+                    FncTaxSyori(intCulDATE, intTaxNo, 1, mintHasu, True, gudtSYOHN(intLine).mdecUKIN)
 
             Case 1 '外
-                gudtSYOHN(I).mdecUKIN = _
-                    FncTaxSyori(intCulDATE, intTaxNo, 1, mintHasu, False, gudtSYOHN(I).mdecUKINS)
+                gudtSYOHN(intLine).mdecUKIN = _
+                    FncTaxSyori(intCulDATE, intTaxNo, 1, mintHasu, False, gudtSYOHN(intLine).mdecUKINS)
 
             Case 9
                 Select Case intURITAX
                     Case 0, 2 'ＴＡＸ無 課税
-                        gudtSYOHN(I).mdecUKINS = _
-                            FncTaxSyori(intCulDATE, intTaxNo, 1, mintHasu, True, gudtSYOHN(I).mdecUKIN)
+                        gudtSYOHN(intLine).mdecUKINS = _
+                            FncTaxSyori(intCulDATE, intTaxNo, 1, mintHasu, True, gudtSYOHN(intLine).mdecUKIN)
                     Case 1 'ＴＡＸ無 非課税
-                        gudtSYOHN(I).mdecUKIN = _
-                            FncTaxSyori(intCulDATE, intTaxNo, 1, mintHasu, False, gudtSYOHN(I).mdecUKINS)
+                        gudtSYOHN(intLine).mdecUKIN = _
+                            FncTaxSyori(intCulDATE, intTaxNo, 1, mintHasu, False, gudtSYOHN(intLine).mdecUKINS)
                 End Select
         End Select
 
@@ -247,23 +241,17 @@ FncDate_Chek_Exit:
 
     Private Sub SubDKIN_Set(ByVal intLine As Integer)
 
-        Dim decDKIN As Decimal
-        Dim decDKINS As Decimal
         Dim intBumon As Integer
         Dim intTaxNo As Integer
         Dim intURITAX As Integer
         Dim intCulDATE As Integer
-        Dim I As Integer
 
         intCulDATE = CInt(Format(Now, "yyyyMMdd"))
         ' mintInKeta is 2 here and 0 in SubUKIN_Set. The shared object keeps whichever was set
         ' last.
         gobj共通TAX.mintInKeta = 2
 
-        I = intLine
-        decDKIN = gudtSYOHN(I).mdecUKIN
-        decDKINS = gudtSYOHN(I).mdecUKINS
-        intBumon = gudtSYOHN(I).mintBUMON
+        intBumon = gudtSYOHN(intLine).mintBUMON
 
         '部門取得
         With gobjBumon
@@ -277,23 +265,23 @@ FncDate_Chek_Exit:
             End If
         End With
 
-        Select Case gudtSYOHN(I).mintURITAX
+        Select Case gudtSYOHN(intLine).mintURITAX
             Case 0, 2 '内
-                gudtSYOHN(I).mdecDKINS = _
-                    FncTaxSyori(intCulDATE, intTaxNo, 1, mintHasu, True, gudtSYOHN(I).mdecDKIN)
+                gudtSYOHN(intLine).mdecDKINS = _
+                    FncTaxSyori(intCulDATE, intTaxNo, 1, mintHasu, True, gudtSYOHN(intLine).mdecDKIN)
 
             Case 1 '外
-                gudtSYOHN(I).mdecDKIN = _
-                    FncTaxSyori(intCulDATE, intTaxNo, 1, mintHasu, False, gudtSYOHN(I).mdecDKINS)
+                gudtSYOHN(intLine).mdecDKIN = _
+                    FncTaxSyori(intCulDATE, intTaxNo, 1, mintHasu, False, gudtSYOHN(intLine).mdecDKINS)
 
             Case 9
                 Select Case intURITAX
                     Case 0, 2 'ＴＡＸ無 課税
-                        gudtSYOHN(I).mdecDKINS = _
-                            FncTaxSyori(intCulDATE, intTaxNo, 1, mintHasu, True, gudtSYOHN(I).mdecDKIN)
+                        gudtSYOHN(intLine).mdecDKINS = _
+                            FncTaxSyori(intCulDATE, intTaxNo, 1, mintHasu, True, gudtSYOHN(intLine).mdecDKIN)
                     Case 1 'ＴＡＸ無 非課税
-                        gudtSYOHN(I).mdecDKIN = _
-                            FncTaxSyori(intCulDATE, intTaxNo, 1, mintHasu, False, gudtSYOHN(I).mdecDKINS)
+                        gudtSYOHN(intLine).mdecDKIN = _
+                            FncTaxSyori(intCulDATE, intTaxNo, 1, mintHasu, False, gudtSYOHN(intLine).mdecDKINS)
                 End Select
         End Select
 
@@ -372,8 +360,6 @@ FncTaxSyori_Exit:
         '実行終了時処理
         '商品のNewデータを納品
         '*****************************
-        Dim strRecode As String     'レコード文字列
-        Dim strItemData As String   '項目データ
         Dim flgFlag As Boolean = True
         Dim Fi As FileInfo
 
@@ -427,7 +413,6 @@ Fnc実行後処理_Exit:
         Dim Read_reader As StreamReader
         Dim strRead_Buf As String
         Dim intKensu As Integer
-        Dim strWriteMsg As String
 
         intKensu = 0
 
@@ -509,8 +494,6 @@ Fnc実行後処理_Exit:
 
         Dim Fnc実行処理_Flg As Boolean = True
         Dim I As Integer
-        Dim J As Integer
-        Dim intCode As Integer
 
         gblnInsert = chkNEW.Checked
         gblnUpdate = chkUPDATE.Checked
@@ -533,11 +516,10 @@ Fnc実行後処理_Exit:
                     ' is written to any store.
                     For I = 0 To .mintTenpo_Max - 1
                         If .mudtTENPO_SET(I).blnTSEL = True Then
-                            intCode = .mudtTENPO_SET(I).intCd
                             gintTenpo_max = gintTenpo_max + 1
                             ' gintTenpo is used from index 1, and element 0 is never filled.
                             ReDim Preserve gintTenpo(gintTenpo_max)
-                            gintTenpo(gintTenpo_max) = intCode
+                            gintTenpo(gintTenpo_max) = .mudtTENPO_SET(I).intCd
                         End If
                     Next
                 End With

@@ -9,7 +9,6 @@ Partial Public Class ProductImportForm
         FncCSV_Data_Set = True
         Dim strXmlName As String = ""
         Dim intXmlCheck As Integer = 0
-        intXmlCheck = 0
         ' Items 90 and 91 are not in gudt項目Data, so they keep an empty name and a check flag of 0.
         ' Any intXml below 90 must be a valid index into that table.
         If intXml < 90 Then

@@ -446,7 +446,6 @@ Partial Public Class ProductImportForm
     '*　機能：ＣＳＶ書出し処理
     '*****************************************************************************
     Private Sub ExportCsv()
-        Dim strIniFilePath As String        'ＣＳＶファイルの場所（ini)
         Dim intRtn As Integer
 
         'ＣＳＶ書出し処理中
@@ -477,8 +476,6 @@ Partial Public Class ProductImportForm
         '２－（１）．ＣＳＶファイル書出し処理
         'データの抽出とＣＳＶファイルの書き込み
         gobjCommDB.pfcCSV_Write_Main()
-
-        strIniFilePath = gobjCommDB.mstrCSV_Write_File_Name     'ＣＳＶファイルパス
         intRtn = gobjCommDB.mintCSV_Write_Status
 
         ' Status 0 means written, 1 means the file is locked and 2 means it is missing. Any other
@@ -632,13 +629,9 @@ PrgExit:
     '*****************************************************************************
     Private Function fncCSV_Write_Item() As Boolean
 
-        Dim blnRtn As Boolean
-        Dim intCnt As Integer           'ＰＧカウンタ
-
         Dim strDATA As String
         Dim intI As Integer
 
-        intCnt = 0
 
         fncCSV_Write_Item = True
         '**************************************************
@@ -707,7 +700,6 @@ NEXT_PROC:
     End Function
 
     Private Function FncCSV読込処理() As Boolean
-        Dim WK_mstrFLDNM As String
         FncCSV読込処理 = True
 
         'タイトルの再設定・メッセージの再設定
@@ -764,7 +756,6 @@ NEXT_PROC:
 
     End Function
     Private Function FncCSV読込処理_GO() As Boolean
-        Dim WK_intTANTO As Integer
         Dim WK_intSet As Integer
         Dim WK_strDATA As String
         ' Encoding.Default is the system ANSI code page, so the file must be in that encoding.

@@ -196,7 +196,6 @@ Partial Public Class ProductImportForm
     ''' outcome, and returns the writer's raw status for the caller to branch on.
     ''' </summary>
     Private Function subPDFFile_Out() As Integer
-        Dim strFileName As String
         Dim intStatus As Integer
 
         gobjCommDB.mstrCSV_Write_Title = Replace(Replace(gHeaderTitle, "　", ""), " ", "") & "ＰＤＦ書出し"
@@ -205,8 +204,6 @@ Partial Public Class ProductImportForm
         gobjCommDB.mstrCSV_Write_Filter = "PDFファイル(*.pdf)|*.PDF"
         gobjCommDB.mstrCSV_Write_Filter_Chk = ".PDF"
         gobjCommDB.pfcCSV_Write_Main()
-
-        strFileName = gobjCommDB.mstrCSV_Write_File_Name
         intStatus = gobjCommDB.mintCSV_Write_Status
 
         ' Statuses 0, 1 and 2 use messages 29, 22 and 23, and any other status uses 20. If

@@ -103,16 +103,14 @@ Public Class RptQM1272_Out
     End Sub
 
     Private Sub RptQM1272_Out_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles MyBase.FetchData
-        Dim iI As Integer
         ' An empty array ends the report on the first fetch.
         If mintI > mintDataMax - 1 Then
             eArgs.EOF = True
             Exit Sub
         End If
-        iI = mintI
         ' Index 0 and records without an error are still fetched but hidden, so the progress bar
         ' counts every record while only flagged ones print.
-        If iI = 0 Or gudtSYOHN(iI).mintERR = 0 Then
+        If mintI = 0 Or gudtSYOHN(mintI).mintERR = 0 Then
             Me.Detail.Visible = False
         Else
             i = i + 1
@@ -123,19 +121,19 @@ Public Class RptQM1272_Out
             ' Flags 2 and 8 must match the checks in SubHead_set so headers and data columns show
             ' or hide together.
             If gudt項目Data(2).intFlag = 1 Then
-                Fields("TENPO").Value = Format(gudtSYOHN(iI).mintTENPO, "#0")
+                Fields("TENPO").Value = Format(gudtSYOHN(mintI).mintTENPO, "#0")
             Else
                 Fields("TENPO").Value = ""
             End If
             If gudt項目Data(8).intFlag = 1 Then
-                Fields("BUMON").Value = Format(gudtSYOHN(iI).mintBUMON, "#0")
+                Fields("BUMON").Value = Format(gudtSYOHN(mintI).mintBUMON, "#0")
             Else
                 Fields("BUMON").Value = ""
             End If
-            Fields("JAN").Value = Format(gudtSYOHN(iI).mlngCD, "#0")
+            Fields("JAN").Value = Format(gudtSYOHN(mintI).mlngCD, "#0")
 
-            Fields("NAME").Value = gudtSYOHN(iI).mstrNM
-            Fields("ERR").Value = gudtSYOHN(iI).mstrErr
+            Fields("NAME").Value = gudtSYOHN(mintI).mstrNM
+            Fields("ERR").Value = gudtSYOHN(mintI).mstrErr
 
         End If
 
