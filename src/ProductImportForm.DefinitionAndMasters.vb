@@ -1,5 +1,5 @@
 Imports System.IO.Directory
-Imports ActiveReports
+Imports DataDynamics.ActiveReports
 
 Partial Public Class ProductImportForm
     Inherits System.Windows.Forms.Form

@@ -1,5 +1,5 @@
 Imports System.IO
-Imports System.Data.OracleClient
+Imports Npgsql
 Partial Public Class ProductImportForm
     Inherits System.Windows.Forms.Form
 
