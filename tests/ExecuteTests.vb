@@ -1,4 +1,4 @@
-''' <summary>Execute (F12), store selection, auto-run and backup clean-up: jobs 3, 4, 15, 1.</summary>
+''' <summary>Execute (F12), store selection, auto-run and backup clean-up.</summary>
 <Collection("form")>
 Public Class ExecuteTests
 

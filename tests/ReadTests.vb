@@ -1,4 +1,4 @@
-''' <summary>Read (F10), operator change (Shift+F1) and settings screen (Shift+F5): jobs 2, 12, 11.</summary>
+''' <summary>Read (F10), operator change (Shift+F1) and settings screen (Shift+F5).</summary>
 <Collection("form")>
 Public Class ReadTests
 

@@ -1,4 +1,4 @@
-''' <summary>Error list display, print, PDF and CSV (F5–F8): jobs 5–8 and the report's rules.</summary>
+''' <summary>Error list display, print, PDF and CSV (F5–F8) and the report's rules.</summary>
 <Collection("form")>
 Public Class ReportTests
 

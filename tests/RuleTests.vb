@@ -1,4 +1,4 @@
-''' <summary>Tax in and out with each rounding type, the JAN check digit, and the definition change (job 10).</summary>
+''' <summary>Tax in and out with each rounding type, the JAN check digit, and the definition change.</summary>
 <Collection("form")>
 Public Class RuleTests
 

@@ -1,6 +1,6 @@
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
-''' <summary>Start, the F-key panel, cancel, settings screen and exit (jobs 1, 11, 13, 14).</summary>
+''' <summary>Start, the F-key panel, cancel, settings screen and exit.</summary>
 <Collection("form")>
 Public Class StartTests
 
